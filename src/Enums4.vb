@@ -1,0 +1,11 @@
+Public Enum RulerMakerDirection
+    LeftToRight
+    RightToLeft
+    UpToDown
+    DownToUp
+End Enum
+
+Public Enum RulerDirection
+    Horizontal
+    Vertical
+End Enum

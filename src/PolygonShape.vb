@@ -1,0 +1,5 @@
+Public Enum PolygonShape
+    Rectangle
+    Ellipse
+    Line
+End Enum
