@@ -125,7 +125,7 @@ Public Class PathUnit
 
         Points = info.GetValue("Points", GetType(List(Of Point)))
 
-        If Me.Revision Is Nothing Then
+        If Me.Revision = Nothing Then
 
         End If
     End Sub

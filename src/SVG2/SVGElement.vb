@@ -103,7 +103,7 @@ Public Class SVGUtil
             ElseIf pointType = &H0 Then
                 strPath.AppendFormat("M {0} {1} ", pt.X, pt.Y)
             Else
-                Debugger.Break()
+                System.Diagnostics.Debugger.Break()
             End If
         Next
 
