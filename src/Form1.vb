@@ -66,6 +66,10 @@ Public Class Form1
         designer.MoveSelectedUnitTop()
     End Sub
 
+    Private Sub btnLastSelectedUnit_Click(sender As Object, e As EventArgs) Handles btnLastSelectedUnit.Click
+        designer.MoveSelectedUnitBottom()
+    End Sub
+
 
     Private Sub designer_DebugMessage(sender As Object, e As DebugMessageEventArgs) Handles designer.DebugMessage
         ListBox1.Items.Add(e.Message)
