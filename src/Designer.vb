@@ -730,13 +730,6 @@ Public Class Designer
                 selectedUnits.Add(target)
             End If
         Next
-        For Each target As Unit In selectedUnits
-            ' The per-unit Selected event is muted, so the host gets one UnitSelected for the
-            ' whole group instead.
-            target.SuppressSelectedEvent = True
-            target.IsSelected = True
-            target.SuppressSelectedEvent = False
-        Next
         ' SelectUnits rejects an empty collection, so an empty band raises no event.
         If selectedUnits.Count > 0 Then
             SelectUnits(selectedUnits)
@@ -749,6 +742,13 @@ Public Class Designer
     ''' <remarks></remarks>
     Public Overridable Sub SelectUnits(ByVal units As UnitCollection)
         If units.Count = 0 Then Throw New ArgumentException("対象の図形が１つもありません。引数unitsには少なくとも１つの要素を含む必要があります。")
+        For Each target As Unit In units
+            ' The per-unit Selected event is muted, so the host gets one UnitSelected for the
+            ' whole group instead.
+            target.SuppressSelectedEvent = True
+            target.IsSelected = True
+            target.SuppressSelectedEvent = False
+        Next
         Dim e As New UnitEventArgs()
         e.Units = units
         OnUnitSelected(e)

@@ -100,7 +100,7 @@ Public Class frmMain
             btnBringToFront.Enabled = True
             btnBringToBack.Enabled = True
 
-            lstUnits.SelectMulti(e.Units)
+            lstUnits.SelectMulti(designer.SelectedUnits)
 
             RefreshPropertyGrid(e.Units)
 
