@@ -192,7 +192,10 @@ Public Class MainWindowTests
         Dim original = AddRectangle(designer, New Rectangle(30, 40, 60, 20))
         original.Text = "copied"
         original.IsSelected = True
-        Item("btnCopy").PerformClick()
+        ' The canvas's right-click menu sends its command to the form, which copies.
+        Using menu As New DesignerMenu(designer)
+            menu.Items(0).PerformClick()
+        End Using
         Item("btnPaste").PerformClick()
 
         Dim pasted = DirectCast(designer.SelectedUnits.Single(), PolygonUnit)
