@@ -84,6 +84,8 @@ Public Class MainWindowTests
     <Fact>
     Public Sub Move_DragAndArrowKeysOnListAndCanvas()
         Dim unit = AddRectangle(designer, New Rectangle(10, 10, 50, 50))
+        Mouse(designer, "MouseMove", New Point(20, 20))
+        Assert.Equal(Cursors.SizeAll, designer.PictureBox.Cursor)
         Gesture(designer, New Point(20, 20), New Point(50, 40))
         Assert.Equal(New Point(40, 30), unit.Location)
         Assert.Equal("位置:40, 30", Item("lblLocation").Text)
@@ -102,6 +104,8 @@ Public Class MainWindowTests
         Dim unit = AddRectangle(designer, New Rectangle(100, 100, 60, 40))
         unit.IsSelected = True
         ' The bottom-right handle is centred on the corner (160,140).
+        Mouse(designer, "MouseMove", New Point(160, 140))
+        Assert.Equal(Cursors.SizeNWSE, designer.PictureBox.Cursor)
         Gesture(designer, New Point(160, 140), New Point(190, 160))
         Assert.Equal(New Rectangle(100, 100, 90, 60), unit.Rectangle)
 
