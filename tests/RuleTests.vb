@@ -82,8 +82,9 @@ Public Class RuleTests
 
     <Fact>
     Public Sub MoveUnitTopAndBottom_KeepTheMovedUnitsInOrder()
-        Dim units = "DCBA".Select(Function(c) AddRectangle(designer, Rectangle.Empty)).ToList()
-        units.ForEach(Sub(u) u.Name = "DCBA"(units.IndexOf(u)))
+        For Each name In "DCBA"
+            AddRectangle(designer, Rectangle.Empty).Name = name
+        Next
         Dim order = Function() String.Concat(designer.Units.Select(Function(u) u.Name))
         Dim selection = designer.Units.Where(Function(u) u.Name = "B" OrElse u.Name = "D").ToList()
         designer.MoveUnitTop(selection)
