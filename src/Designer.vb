@@ -590,15 +590,16 @@ Public Class Designer
                 End Select
             Next
 
-            ' Only units that completed a gesture are released. A Selector picks the units it
-            ' fully encloses and is then removed from the canvas.
+            ' Only units that completed a gesture are released, with every capture of each (a
+            ' handle's unit is captured twice). A Selector picks the units it fully encloses and
+            ' is then removed from the canvas.
             For Each fixedUnit As Unit In fixedUnits
                 If TypeOf fixedUnit Is Selector Then
                     '選択
                     SelectFromRectangle(fixedUnit.Rectangle)
                     Me.Remove(fixedUnit)
                 End If
-                Me.CapturedUnits.Remove(fixedUnit)
+                Me.CapturedUnits.RemoveAll(Function(captured) captured Is fixedUnit)
             Next
         End If
     End Sub

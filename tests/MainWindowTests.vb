@@ -120,6 +120,23 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
+    Public Sub HandleAndGripGesturesReleaseTheirUnitSoDrawingGoesOnAfterDelete()
+        Dim unit = AddRectangle(designer, New Rectangle(100, 100, 60, 40))
+        unit.IsSelected = True
+        Gesture(designer, New Point(160, 140), New Point(190, 160))
+        Assert.Empty(designer.CapturedUnits)
+        Gesture(designer, New Point(145, 80), New Point(160, 80))
+        Assert.NotEqual(0, unit.Rotation)
+        Assert.Empty(designer.CapturedUnits)
+
+        DirectCast(Member(form, "mainPanel"), Panel).Focus()
+        CallPrivate(form, "OnKeyUp", New KeyEventArgs(Keys.Delete))
+        Item("btnToolRect").PerformClick()
+        Gesture(designer, New Point(10, 10), New Point(50, 40))
+        Assert.Equal(New Rectangle(10, 10, 40, 30), designer.SelectedUnits.Single().Rectangle)
+    End Sub
+
+    <Fact>
     Public Sub Delete_SelectionWithDeleteKeyAndAllAfterConfirmation()
         Dim kept = AddRectangle(designer, New Rectangle(10, 10, 50, 50))
         Dim deleted = AddRectangle(designer, New Rectangle(100, 10, 50, 50))
