@@ -513,11 +513,12 @@ Public Class Designer
                         Dim horizontal As Integer = (Windows.Forms.Control.MousePosition.X - u.BeforeRotateMousePosition.X)
                         Dim vertical As Integer = Math.Max(0, (Windows.Forms.Control.MousePosition.Y - u.BeforeRotateMousePosition.Y))
 
-                        ' A full turn takes twice the unit's height in mouse travel. Example:
+                        ' A full turn takes twice the unit's height in mouse travel, or twice its
+                        ' width when it has no height, such as a flat line. Example:
                         ' height 50 gives 100 px per turn, so 25 px to the right adds 90 degrees
                         ' to the start angle. Leftward travel makes the total negative. Upward
                         ' travel counts as 0, and travel is capped at one turn.
-                        Dim oneRound As Integer = u.Size.Height * 2
+                        Dim oneRound As Integer = If(u.Size.Height = 0, u.Size.Width, u.Size.Height) * 2
                         Dim totalDistance As Integer = Math.Min(oneRound, horizontal + vertical)
                         Dim degree As Integer = CInt(360 * (totalDistance / oneRound)) + u.BeforeRotateRotation
                         ' Only values above 360 are wrapped: 360 itself and negative angles are

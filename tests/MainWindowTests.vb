@@ -117,6 +117,14 @@ Public Class MainWindowTests
         Gesture(designer, New Point(175, 67), New Point(225, 67))
         Assert.Equal(90, unit.Rotation)
         Assert.True(unit.IsSelected)
+
+        ' A flat line has no height, so its width sets the travel for a turn.
+        Dim line = designer.AddLine()
+        line.Location = New Point(300, 300)
+        line.Size = New Size(50, 0)
+        line.IsSelected = True
+        Gesture(designer, New Point(325, 300), New Point(350, 300))
+        Assert.Equal(90, line.Rotation)
     End Sub
 
     <Fact>
