@@ -40,6 +40,7 @@ Public Class PolygonUnit
         opacityValue = 255
     End Sub
 
+    <Xml.Serialization.XmlIgnore()>
     Public Property BackColor As Color
         Get
             Return backColorValue
@@ -49,6 +50,15 @@ Public Class PolygonUnit
             If value = backColorValue Then Return
             backColorValue = value
             GenerateBackBrush()
+        End Set
+    End Property
+    <ComponentModel.EditorBrowsable(ComponentModel.EditorBrowsableState.Never)>
+    Public Property BackColorForSerializer As String
+        Get
+            Return SerializeUtility.SerializeByTypeConverter(BackColor)
+        End Get
+        Set(strValue As String)
+            BackColor = SerializeUtility.DeserializeByTypeConverter(Of Color)(strValue)
         End Set
     End Property
 

@@ -19,7 +19,7 @@ Public Class TestTypeConverter
     End Function 'CanConvertFrom
 
     Public Overrides Function CanConvertTo(ByVal context As ITypeDescriptorContext, ByVal destinationType As Type) As Boolean
-        If destinationType.FullName = "System.Boolean" Then
+        If destinationType.FullName = "System.String" Then
             Return True
         End If
         Return False
@@ -45,7 +45,8 @@ Public Class TestTypeConverter
     Public Overrides Function ConvertTo(ByVal context As ITypeDescriptorContext, ByVal culture As System.Globalization.CultureInfo, ByVal value As Object, ByVal destinationType As Type) As Object
         If destinationType Is GetType(System.String) Then
             ' The two texts here must match those in GetStandardValues and ConvertFrom, or a value
-            ' would not survive the round trip.
+            ' would not survive the round trip. A standard value is already one of those texts.
+            If TypeOf value Is String Then Return value
             If CBool(value) Then
                 Return "維持する"
             Else

@@ -176,7 +176,9 @@ Public Class Unit
 
     Public Sub BeginSelect()
         IsSelected = True
-        ' Attaches handles even when not Resizable or already selected.
+        ' Attaches handles even when not Resizable or already selected. Any handles that the
+        ' selection has just attached are removed first, so no old set stays in the designer.
+        DetachBoxes()
         AttachBoxes()
     End Sub
 

@@ -111,5 +111,30 @@ Public Class RuleTests
         Using path As New GraphicsPath(points, types)
             Assert.Equal("M 0 0 L 10 0 C 20 0 20 10 10 10 ", SVG2.SVGUtil.ToSVGPath(path.PathData).d)
         End Using
+        Using closed As New GraphicsPath(points, New Byte() {0, 1, 3, 3, &H83})
+            Assert.Equal("M 0 0 L 10 0 C 20 0 20 10 10 10 Z ", SVG2.SVGUtil.ToSVGPath(closed.PathData).d)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub BeginSelect_LeavesOneSetOfHandlesInTheDesigner()
+        Dim unit = AddRectangle(designer, New Rectangle(10, 10, 50, 50))
+        unit.BeginSelect()
+        Assert.Equal(10, designer.Units.Count)
+        unit.EndSelect()
+        Assert.Single(designer.Units)
+    End Sub
+
+    <Fact>
+    Public Sub XmlSerialize_KeepsTheBackColor()
+        Dim unit As New PolygonUnit With {.BackColor = Color.Lime}
+        Assert.Equal(Color.Lime, form.Deserialize(Of PolygonUnit)(form.Serialize(unit)).BackColor)
+    End Sub
+
+    <Fact>
+    Public Sub TestTypeConverter_ShowsAStandardValueAsItsOwnText()
+        Dim converter As New TestTypeConverter()
+        Assert.Equal("維持しない", converter.ConvertToString("維持しない"))
+        Assert.Equal("維持する", converter.ConvertToString(True))
     End Sub
 End Class

@@ -58,7 +58,7 @@ Public Class SvgExportTests
                          "stroke-linecap", "round", "stroke-linejoin", "round")
         AssertAttributes(paths(1), "fill", "Black", "stroke", "none")
         Assert.Equal(paths(0).GetAttribute("d"), paths(1).GetAttribute("d"))
-        AssertAttributes(paths(2), "d", "M 300 50 L 340 0 L 340 30 L 400 30 L 400 70 L 340 70 L 340 100 L 300 50 ",
+        AssertAttributes(paths(2), "d", "M 300 50 L 340 0 L 340 30 L 400 30 L 400 70 L 340 70 L 340 100 L 300 50 Z ",
                          "fill", "Red", "stroke", "Red", "stroke-width", "1")
     End Sub
 

@@ -61,6 +61,8 @@ Public Class SVGRect
         writer.Write(String.Format("y=""{0}"" ", Me.Y))
         writer.Write(String.Format("width=""{0}"" ", Me.Width))
         writer.Write(String.Format("height=""{0}"" ", Me.Height))
+        writer.Write(String.Format("rx=""{0}"" ", Me.Rx))
+        writer.Write(String.Format("ry=""{0}"" ", Me.Ry))
         MyBase.Render(writer)
         writer.Write("/>")
         Return ""
@@ -90,14 +92,17 @@ Public Class SVGUtil
             Dim pt As PointF = gp.Points(i)
             Dim pointType As Byte = gp.Types(i)
             ' Type 3 also has bit 1 set, so this test must come before the line test. A curve uses
-            ' this point and the next two, and the loop skips past them.
+            ' this point and the next two, and the loop skips past them. The close flag (&H80) sits
+            ' on the last point of a closed figure, so a line or curve ending there writes Z after it.
             If (pointType And &H3) = &H3 Then
                 Dim cp1 As PointF = gp.Points(i + 1)
                 Dim cp2 As PointF = gp.Points(i + 2)
                 i += 2
                 strPath.AppendFormat("C {0} {1} {2} {3} {4} {5} ", pt.X, pt.Y, cp1.X, cp1.Y, cp2.X, cp2.Y)
+                If (gp.Types(i) And &H80) = &H80 Then strPath.Append("Z ")
             ElseIf (pointType And &H1) = &H1 Then
                 strPath.AppendFormat("L {0} {1} ", pt.X, pt.Y)
+                If (pointType And &H80) = &H80 Then strPath.Append("Z ")
             ElseIf (pointType And &H80) = &H80 Then
                 strPath.Append("Z ")
             ElseIf pointType = &H0 Then
