@@ -661,6 +661,7 @@ Public Class Designer
             ' rulers out.
             Dim rulerTransform As New Matrix(1, 0, 0, 1, Me.HorizontalRuler.Padding, Me.VerticalRuler.Padding)
             g.Transform = rulerTransform
+            rulerTransform.Dispose()
         End If
         g.FillRectangle(Me.backBrush, 0, 0, Me.Size.Width, Me.Size.Height)
         ' Drawing runs from the last index to index 0, so index 0 ends up on top. This matches Add
@@ -960,9 +961,8 @@ Public Class Designer
     Public Sub FitWorkspaceSize(ByVal minimumSize As Size)
 
         ' Boxes are skipped. The size is the largest corner position among the other units, never
-        ' below minimumSize. With no such units the loop body never runs and the size becomes 0 x
-        ' 0.
-        Dim maxWidth, maxHeight As Integer
+        ' below minimumSize. With no such units the size is minimumSize.
+        Dim maxWidth As Integer = minimumSize.Width, maxHeight As Integer = minimumSize.Height
         For Each target As Unit In Me.Units
             '付属品を走査対象から外す
             If Not TypeOf target Is Box Then

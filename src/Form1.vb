@@ -102,6 +102,8 @@ Public Class Form1
                     GraphicUtility.SavePng(bitmap, dialog.FileName)
 
             End Select
+            g.Dispose()
+            bitmap.Dispose()
 
         End Using
 

@@ -35,6 +35,7 @@ Public Class GraphicUtility
             ' example, 200x100 drawn to 50x50 is squeezed four times horizontally but only twice
             ' vertically.
             Graphic.DrawImage(Source, CalculatedRect)
+            Graphic.Dispose()
             Return newBitmap
         End If
     End Function
@@ -50,12 +51,12 @@ Public Class GraphicUtility
         ' for the WPF encoder.
         image.Save(m, ImageFormat.Bmp)
         ' FileMode.Create overwrites any existing file with this name.
-        Dim s As New FileStream(fileName, FileMode.Create)
-        Dim e As New GifBitmapEncoder()
-        e.Frames.Add(BitmapFrame.Create(m))
-        e.Save(s)
+        Using s As New FileStream(fileName, FileMode.Create)
+            Dim e As New GifBitmapEncoder()
+            e.Frames.Add(BitmapFrame.Create(m))
+            e.Save(s)
+        End Using
         m.Close()
-        s.Close()
     End Sub
 
     ''' <summary>
@@ -67,12 +68,12 @@ Public Class GraphicUtility
         Dim m As New MemoryStream
         ' Same in-memory BMP round trip as SaveGIF, with the PNG encoder.
         image.Save(m, ImageFormat.Bmp)
-        Dim s As New FileStream(fileName, FileMode.Create)
-        Dim e As New PngBitmapEncoder()
-        e.Frames.Add(BitmapFrame.Create(m))
-        e.Save(s)
+        Using s As New FileStream(fileName, FileMode.Create)
+            Dim e As New PngBitmapEncoder()
+            e.Frames.Add(BitmapFrame.Create(m))
+            e.Save(s)
+        End Using
         m.Close()
-        s.Close()
     End Sub
 
     ''' <summary>
@@ -84,12 +85,12 @@ Public Class GraphicUtility
         Dim m As New MemoryStream
         ' Same in-memory BMP round trip as SaveGIF, with the BMP encoder.
         image.Save(m, ImageFormat.Bmp)
-        Dim s As New FileStream(fileName, FileMode.Create)
-        Dim e As New BmpBitmapEncoder()
-        e.Frames.Add(BitmapFrame.Create(m))
-        e.Save(s)
+        Using s As New FileStream(fileName, FileMode.Create)
+            Dim e As New BmpBitmapEncoder()
+            e.Frames.Add(BitmapFrame.Create(m))
+            e.Save(s)
+        End Using
         m.Close()
-        s.Close()
     End Sub
 
 

@@ -66,6 +66,7 @@ Public Class PathUnit
             ' centre, truncated to whole pixels.
             rotationMx.RotateAt(Me.Rotation, New PointF(CType(Me.Size.Width \ 2 + Me.Location.X, Integer), CType(Me.Size.Height \ 2 + Me.Location.Y, Integer)))
             path.Transform(rotationMx)
+            rotationMx.Dispose()
         End If
 
         g.FillPath(Me.BackBrush, path)
@@ -73,6 +74,7 @@ Public Class PathUnit
         If Me.BorderWidth > 0 Then
             g.DrawPath(Me.BorderPen, path)
         End If
+        path.Dispose()
     End Sub
 
     ''' <summary>

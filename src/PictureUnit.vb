@@ -36,6 +36,7 @@ Public Class PictureUnit
                 ' 101 puts the centre at 50.
                 m.RotateAt(Rotation, New PointF(Size.Width \ 2 + Location.X, Size.Height \ 2 + Location.Y))
                 g.Transform = m
+                m.Dispose()
             End If
             g.DrawImage(Image, Location)
             ' Resetting stops the rotation from carrying over to units drawn afterwards on the
@@ -46,7 +47,9 @@ Public Class PictureUnit
     Public Overrides Sub Resize(newSize As Size)
         MyBase.Resize(newSize)
         ' The base Resize can adjust Size, so that result is used rather than newSize. A zero side
-        ' makes Magnify return Nothing, and Draw then skips the picture.
+        ' makes Magnify return Nothing, and Draw then skips the picture. The previous scaled copy
+        ' is disposed, but never the original that Image starts as.
+        If Image IsNot OriginalImage Then Image?.Dispose()
         Image = GraphicUtility.Magnify(OriginalImage, Size)
     End Sub
     Public Overrides Sub Save(info As Runtime.Serialization.SerializationInfo)

@@ -150,6 +150,7 @@ Public Class PolygonUnit
         Dim newBorderPen As Pen
         ' The pen uses BorderColor's own alpha; Opacity is not applied to it.
         newBorderPen = New Pen(BorderColor, BorderWidth)
+        borderPenValue?.Dispose()
         BorderPen = newBorderPen
     End Sub
     Public Overridable Sub GenerateBackBrush()
@@ -162,11 +163,13 @@ Public Class PolygonUnit
         Else
             newBackBrush = New SolidBrush(Color.FromArgb(Opacity, BackColor.R, BackColor.G, BackColor.B))
         End If
+        backBrushValue?.Dispose()
         BackBrush = newBackBrush
     End Sub
     Public Overridable Sub GenerateTextBrush()
         Dim newTextBrush As Brush
         newTextBrush = New SolidBrush(Me.ForeColor)
+        textBrushValue?.Dispose()
         TextBrush = newTextBrush
     End Sub
     Public Overrides Sub Draw(g As Graphics, permanentOnly As Boolean)
@@ -183,6 +186,7 @@ Public Class PolygonUnit
             ' Rotation is about the box centre, using integer halves of Size.
             m.RotateAt(Rotation, New PointF(Size.Width \ 2 + Location.X, Size.Height \ 2 + Location.Y))
             g.Transform = m
+            m.Dispose()
         End If
 
         ' The order is fill, then text, then border, so the outline sits on top of any text

@@ -27,7 +27,7 @@ Public Class RulerMarker
     ''' </summary>
     Protected Function GenerateGraphicsPath() As GraphicsPath
         Dim pts(2) As Point
-        Dim types() As Byte = {1, 1, 1}
+        Dim types() As Byte = {0, 1, 1}
 
         Select Case Me.Direction
             Case RulerMakerDirection.LeftToRight

@@ -15,7 +15,7 @@ Public Class SerializeUtility
         Using ms As New MemoryStream()
             Dim f As New BinaryFormatter()
             f.Serialize(ms, target)
-            Dim buff = ms.GetBuffer()
+            Dim buff = ms.ToArray()
             ms.Close()
             Return buff
         End Using

@@ -96,8 +96,10 @@ Public Class UnitListBox
             Dim index As Integer = Me.Items.IndexOf(targetUnit)
             If index >= 0 Then
                 If count <> index Then
+                    Dim selected As Boolean = Me.GetSelected(index)
                     Me.Items.RemoveAt(index)
                     Me.Items.Insert(count, targetUnit)
+                    Me.SetSelected(count, selected)
                 End If
                 count += 1
             End If

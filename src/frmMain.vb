@@ -268,6 +268,8 @@ Public Class frmMain
                 Case ".WIG" : SaveAsWig(dlg.FileName)
                 Case ".SVG" : SaveAsSvg(dlg.FileName)
             End Select
+            gr.Dispose()
+            bmp.Dispose()
             WorkFileName = dlg.FileName
         End Using
     End Sub
@@ -296,20 +298,21 @@ Public Class frmMain
     End Sub
 
     Private Sub mnuFileOpen_Click(sender As Object, e As EventArgs) Handles mnuFileOpen.Click
-        Dim dlg As New OpenFileDialog
-        If Len(WorkFileName) > 0 Then
-            dlg.InitialDirectory = Path.GetDirectoryName(WorkFileName)
-        End If
-        dlg.Filter = "対応している形式|*.wig;*.png;*.gif;*.bmp;*.jpg;*.jpeg|すべてのファイル|*.*|Web Image Generator(*.wig)|*.wig|png(*.png)|*.png|gif(*.gif)|*.gif|bmp(*.bmp)|*.bmp"
-        If dlg.ShowDialog() = DialogResult.Cancel Then
-            Return
-        End If
-        designer.Clear()
-        Select Case Path.GetExtension(dlg.FileName).ToUpper
-            Case ".GIF", ".PNG", ".BMP", ".JPG", ".JPEG" : designer.AddImage(dlg.FileName)
-            Case ".WIG" : LoadFromWig(dlg.FileName)
-        End Select
-        designer.FitWorkspaceSize(designer.MinimumSize)
+        Using dlg As New OpenFileDialog
+            If Len(WorkFileName) > 0 Then
+                dlg.InitialDirectory = Path.GetDirectoryName(WorkFileName)
+            End If
+            dlg.Filter = "対応している形式|*.wig;*.png;*.gif;*.bmp;*.jpg;*.jpeg|すべてのファイル|*.*|Web Image Generator(*.wig)|*.wig|png(*.png)|*.png|gif(*.gif)|*.gif|bmp(*.bmp)|*.bmp"
+            If dlg.ShowDialog() = DialogResult.Cancel Then
+                Return
+            End If
+            designer.Clear()
+            Select Case Path.GetExtension(dlg.FileName).ToUpper
+                Case ".GIF", ".PNG", ".BMP", ".JPG", ".JPEG" : designer.AddImage(dlg.FileName)
+                Case ".WIG" : LoadFromWig(dlg.FileName)
+            End Select
+            designer.FitWorkspaceSize(designer.MinimumSize)
+        End Using
 
     End Sub
 
