@@ -85,9 +85,9 @@ Public Class Unit
         End Get
         Set
             If Value AndAlso Not fixAspectRatioValue Then
-                ' The ratio is captured only when switching from off to on. A zero height gives
-                ' Infinity or NaN here, not an exception.
-                OriginalAspectRatio = CDbl(Size.Width) / CDbl(Size.Height)
+                ' The ratio is captured only when switching from off to on. Each side counts as at
+                ' least 1, as in Designer.CalcNewResize, so a flat unit gives a finite ratio.
+                OriginalAspectRatio = CDbl(Math.Max(Size.Width, 1)) / CDbl(Math.Max(Size.Height, 1))
             End If
             fixAspectRatioValue = Value
         End Set
@@ -420,7 +420,7 @@ Public Class Unit
         If FixAspectRatio Then
             ' The ratio is taken again from the rounded result, so later resizes keep the ratio
             ' this resize produced.
-            OriginalAspectRatio = CDbl(Size.Width) / CDbl(Size.Height)
+            OriginalAspectRatio = CDbl(Math.Max(Size.Width, 1)) / CDbl(Math.Max(Size.Height, 1))
         End If
     End Sub
 

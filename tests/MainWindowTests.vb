@@ -125,6 +125,10 @@ Public Class MainWindowTests
         line.IsSelected = True
         Gesture(designer, New Point(325, 300), New Point(350, 300))
         Assert.Equal(90, line.Rotation)
+        ' Keeping its ratio counts the missing height as 1.
+        line.PropertyBinder.FixAspectRatio = True
+        Gesture(designer, New Point(350, 300), New Point(400, 300))
+        Assert.Equal(New Rectangle(300, 300, 100, 2), line.Rectangle)
     End Sub
 
     <Fact>
