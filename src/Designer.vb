@@ -967,8 +967,8 @@ Public Class Designer
             '付属品を走査対象から外す
             If Not TypeOf target Is Box Then
                 Dim rsPos As Point = target.RSPositionWithBorder
-                maxWidth = Math.Max(Math.Max(maxWidth, rsPos.X), minimumSize.Width)
-                maxHeight = Math.Max(Math.Max(maxHeight, rsPos.Y), minimumSize.Height)
+                maxWidth = Math.Max(maxWidth, rsPos.X)
+                maxHeight = Math.Max(maxHeight, rsPos.Y)
             End If
         Next
         Me.Size = New Size(maxWidth, maxHeight)
