@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Repository is Shared, so one dictionary serves the whole process.
 ''' </summary>
-Public Class NaimgContainer
+Public Class NamingContainer
     ''' <summary>
     ''' IDリポジトリ
     ''' </summary>
