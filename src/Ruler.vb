@@ -21,8 +21,8 @@ Public Class Ruler
             Me.Size = New Size(640, Padding)
 
             ' Only the horizontal ruler gets markers, one at each end.
-            Markers.Add(New RulerMarker(RulerMakerDirection.LeftToRight, Me))
-            Markers.Add(New RulerMarker(RulerMakerDirection.RightToLeft, Me))
+            Markers.Add(New RulerMarker(RulerMarkerDirection.LeftToRight, Me))
+            Markers.Add(New RulerMarker(RulerMarkerDirection.RightToLeft, Me))
 
         Else
             Me.Location = New Point(0, Padding)

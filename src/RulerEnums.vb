@@ -1,4 +1,4 @@
-Public Enum RulerMakerDirection
+Public Enum RulerMarkerDirection
     LeftToRight
     RightToLeft
     UpToDown

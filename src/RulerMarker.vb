@@ -9,11 +9,11 @@ Public Class RulerMarker
     ''' <summary>
     ''' 向き
     ''' </summary>
-    Public Property Direction As RulerMakerDirection
+    Public Property Direction As RulerMarkerDirection
     Public Property Ruler As Ruler
     Public Property Path As GraphicsPath
 
-    Public Sub New(direction As RulerMakerDirection, ruler As Ruler)
+    Public Sub New(direction As RulerMarkerDirection, ruler As Ruler)
         Me.Direction = direction
         Me.Ruler = ruler
 
@@ -30,11 +30,11 @@ Public Class RulerMarker
         Dim types() As Byte = {0, 1, 1}
 
         Select Case Me.Direction
-            Case RulerMakerDirection.LeftToRight
+            Case RulerMarkerDirection.LeftToRight
                 pts(0) = New Point(0, 0)
                 pts(1) = New Point(Ruler.Padding, Ruler.Padding \ 2)
                 pts(2) = New Point(0, Ruler.Padding)
-            Case RulerMakerDirection.RightToLeft
+            Case RulerMarkerDirection.RightToLeft
                 pts(0) = New Point(Ruler.Size.Width, 0)
                 pts(1) = New Point(Ruler.Size.Width - Ruler.Padding, Ruler.Padding \ 2)
                 pts(2) = New Point(Ruler.Size.Width, Ruler.Padding)
