@@ -132,8 +132,8 @@ Public Class PathUnit
         End If
     End Sub
 
-    Public Overrides Sub Resotre()
-        MyBase.Resotre()
+    Public Overrides Sub Restore()
+        MyBase.Restore()
 
     End Sub
 #End Region

@@ -70,8 +70,8 @@ Public Class PictureUnit
         Image = SerializeUtility.Deserialize(Of Bitmap)(ObjectBytes)
         Dim currentRevision = Revision
     End Sub
-    Public Overrides Sub Resotre()
-        MyBase.Resotre()
+    Public Overrides Sub Restore()
+        MyBase.Restore()
         ' Save does not write the binder, so a new one is built here.
         PropertyBinder = New PropertyBinder(Me)
         Dim currentRevision = Revision

@@ -418,7 +418,7 @@ Public Class PolygonUnit
         End Set
     End Property
     ''' <summary>
-    ''' The key names must match Load. The cached brush, pens and text path are not saved; Resotre
+    ''' The key names must match Load. The cached brush, pens and text path are not saved; Restore
     ''' rebuilds them.
     ''' </summary>
     Public Overrides Sub Save(info As Runtime.Serialization.SerializationInfo)
@@ -451,8 +451,8 @@ Public Class PolygonUnit
     ''' <summary>
     ''' Caches are rebuilt from the loaded fields. GenerateTextPath uses the saved DpiY.
     ''' </summary>
-    Public Overrides Sub Resotre()
-        MyBase.Resotre()
+    Public Overrides Sub Restore()
+        MyBase.Restore()
         Me.GenerateBackBrush()
         Me.BorderPen.Width = Me.BorderWidth
         Me.GenerateBorderPen()

@@ -208,7 +208,7 @@ Public Class PropertyBinder
 
     ''' <summary>
     ''' Note lives only on the binder, not on the unit. The Save overrides shown do not write it,
-    ''' and Resotre builds a new binder with it empty.
+    ''' and Restore builds a new binder with it empty.
     ''' </summary>
     Private _Note As String = ""
     <ComponentModel.Category(DefaultCategory)>

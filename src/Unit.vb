@@ -508,7 +508,7 @@ Public Class Unit
 
     End Sub
 
-    Public Overridable Sub Resotre()
+    Public Overridable Sub Restore()
         Select Case Revision
 
             Case 1
@@ -523,7 +523,7 @@ Public Class Unit
     ''' </summary>
     Protected Sub New(ByVal info As SerializationInfo, ByVal context As StreamingContext)
         Load(info)
-        Resotre()
+        Restore()
     End Sub
 
     Public Property IsSupportUnit As Boolean = False
