@@ -102,7 +102,7 @@ Public Class PolygonUnitPropertyBinder
     <ComponentModel.DisplayName("枠線の太さ")>
     <ComponentModel.Category(DefaultCategory)>
     <ComponentModel.Description("枠線の太さです。0にすると枠線は描画されません。")>
-    Public Property BoderWidth As Integer
+    Public Property BorderWidth As Integer
         Get
             Return CType(Parent, PolygonUnit).BorderWidth
         End Get

@@ -199,7 +199,7 @@ Public Class MainWindowTests
         binder.Size = New Size(80, 0)
         binder.BackColor = Color.Green
         binder.BorderColor = Color.Navy
-        binder.BoderWidth = 7
+        binder.BorderWidth = 7
         binder.Shape = PolygonShape.Ellipse
         binder.Text = "abc"
         binder.Font = New Font(FontFamily.GenericSansSerif, 30)
