@@ -450,7 +450,7 @@ Public Class Designer
 
     Private mouseDownPosition As Point
     Private mouseDownUnit As Unit
-    Private mouseOnedUnit As Unit
+    Private mouseOnUnit As Unit
 
     Private Sub pictureBoxValue_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pictureBoxValue.MouseMove
 
@@ -620,21 +620,21 @@ Public Class Designer
         ' Tracks one hovered unit: the old one gets MouseOff before the new one gets MouseOn, and
         ' nothing is called while it stays the same.
         If discoveredUnit Is Nothing Then
-            If Me.mouseOnedUnit Is Nothing Then
+            If Me.mouseOnUnit Is Nothing Then
             Else
-                Me.mouseOnedUnit.MouseOff(position)
-                Me.mouseOnedUnit = Nothing
+                Me.mouseOnUnit.MouseOff(position)
+                Me.mouseOnUnit = Nothing
             End If
         Else
 
-            If Me.mouseOnedUnit Is Nothing Then
+            If Me.mouseOnUnit Is Nothing Then
                 discoveredUnit.MouseOn(position)
-                Me.mouseOnedUnit = discoveredUnit
-            ElseIf discoveredUnit Is Me.mouseOnedUnit Then
+                Me.mouseOnUnit = discoveredUnit
+            ElseIf discoveredUnit Is Me.mouseOnUnit Then
             Else
-                Me.mouseOnedUnit.MouseOff(position)
+                Me.mouseOnUnit.MouseOff(position)
                 discoveredUnit.MouseOn(position)
-                Me.mouseOnedUnit = discoveredUnit
+                Me.mouseOnUnit = discoveredUnit
             End If
         End If
 

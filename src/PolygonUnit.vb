@@ -219,13 +219,13 @@ Public Class PolygonUnit
         g.ResetTransform()
     End Sub
     Public Overrides Sub RenderSvg(writer As System.IO.StreamWriter)
-        Dim backupPen As String = ""
+        Dim groupEnd As String = ""
         If Rotation <> 0 Then
             Dim rotsvg As New SVG2.SVGCoordinate
             rotsvg.Transforms.Add(New SVG2.Transform() With {.Rotate = Rotation, .RotateCenter = CenterPosition})
             ' The string returned here is written only after the shape and text, so both end up
             ' between the two outputs.
-            backupPen = rotsvg.Render(writer)
+            groupEnd = rotsvg.Render(writer)
         End If
 
         Select Case Shape
@@ -288,7 +288,7 @@ Public Class PolygonUnit
             writer.WriteLine()
         End If
         If Rotation <> 0 Then
-            writer.WriteLine(backupPen)
+            writer.WriteLine(groupEnd)
         End If
     End Sub
     Protected Overridable Sub DrawText(g As Graphics, text As String)

@@ -30,36 +30,36 @@ Public Class frmMain
 
     Private Sub debugger_Tick(sender As Object, e As EventArgs) Handles debugger.Tick
         debugger.DebugLine1 = "図形：" & designer.Units.Count
-        Dim cnt0 As Integer = 0
-        Dim cnt1 As Integer = 0
-        Dim cnt2 As Integer = 0
-        Dim cnt3 As Integer = 0
-        Dim cnt4 As Integer = 0
-        Dim cnt5 As Integer = 0
+        Dim noneCount As Integer = 0
+        Dim selectCount As Integer = 0
+        Dim gazeCount As Integer = 0
+        Dim dragCount As Integer = 0
+        Dim resizeCount As Integer = 0
+        Dim rotateCount As Integer = 0
         For Each u As Unit In designer.Units
             Select Case u.Status
                 Case UnitStatus.None
-                    cnt0 += 1
+                    noneCount += 1
                 Case UnitStatus.Gazing
-                    cnt2 += 1
+                    gazeCount += 1
                 Case UnitStatus.Dragging
-                    cnt3 += 1
+                    dragCount += 1
                 Case UnitStatus.Resizing
-                    cnt4 += 1
+                    resizeCount += 1
                 Case UnitStatus.Rotating
-                    cnt5 += 1
+                    rotateCount += 1
             End Select
             If u.IsSelected Then
-                cnt1 += 1
+                selectCount += 1
             End If
         Next
 
-        debugger.DebugLine2 = "None:     " & cnt0.ToString
-        debugger.DebugLine3 = "Select:   " & cnt1.ToString
-        debugger.DebugLine4 = "Gazing:   " & cnt2.ToString
-        debugger.DebugLine5 = "Dragging: " & cnt3.ToString
-        debugger.DebugLine6 = "Resize:   " & cnt4.ToString
-        debugger.DebugLine7 = "Rotating:   " & cnt5.ToString
+        debugger.DebugLine2 = "None:     " & noneCount.ToString
+        debugger.DebugLine3 = "Select:   " & selectCount.ToString
+        debugger.DebugLine4 = "Gazing:   " & gazeCount.ToString
+        debugger.DebugLine5 = "Dragging: " & dragCount.ToString
+        debugger.DebugLine6 = "Resize:   " & resizeCount.ToString
+        debugger.DebugLine7 = "Rotating:   " & rotateCount.ToString
         debugger.DebugLine8 = "Captured: " & designer.CapturedUnits.Count.ToString
     End Sub
 
