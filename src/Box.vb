@@ -33,11 +33,11 @@ Public Class Box
             Case BoxDirection.TopRight
                 Me.Location = Parent.Location + New Size(Parent.Size.Width - Diff, -Diff)
             Case BoxDirection.MiddleLeft
-                Me.Location = Parent.Location + New Size(-5, Parent.Size.Height \ 2 - Diff)
+                Me.Location = Parent.Location + New Size(-Diff, Parent.Size.Height \ 2 - Diff)
             Case BoxDirection.MiddleRight
                 Me.Location = Parent.Location + New Size(Parent.Size.Width - Diff, Parent.Size.Height \ 2 - Diff)
             Case BoxDirection.BottomLeft
-                Me.Location = Parent.Location + New Size(-5, Parent.Size.Height - Diff)
+                Me.Location = Parent.Location + New Size(-Diff, Parent.Size.Height - Diff)
             Case BoxDirection.BottomCenter
                 Me.Location = Parent.Location + New Size(Parent.Size.Width \ 2 - Diff, Parent.Size.Height - Diff)
             Case BoxDirection.BottomRight
