@@ -507,26 +507,25 @@ Public Class Designer
                             FitWorkspaceSize(Me.MinimumSize)
                         End If
                     Case UnitStatus.Rotating
-                        Dim u As Unit = captured
                         ' MousePosition is in screen coordinates, so this is only consistent if
                         ' BeforeRotateMousePosition was recorded in screen coordinates as well.
-                        Dim horizontal As Integer = (Windows.Forms.Control.MousePosition.X - u.BeforeRotateMousePosition.X)
-                        Dim vertical As Integer = Math.Max(0, (Windows.Forms.Control.MousePosition.Y - u.BeforeRotateMousePosition.Y))
+                        Dim horizontal As Integer = (Windows.Forms.Control.MousePosition.X - captured.BeforeRotateMousePosition.X)
+                        Dim vertical As Integer = Math.Max(0, (Windows.Forms.Control.MousePosition.Y - captured.BeforeRotateMousePosition.Y))
 
                         ' A full turn takes twice the unit's height in mouse travel, or twice its
                         ' width when it has no height, such as a flat line. Example:
                         ' height 50 gives 100 px per turn, so 25 px to the right adds 90 degrees
                         ' to the start angle. Leftward travel makes the total negative. Upward
                         ' travel counts as 0, and travel is capped at one turn.
-                        Dim oneRound As Integer = If(u.Size.Height = 0, u.Size.Width, u.Size.Height) * 2
+                        Dim oneRound As Integer = If(captured.Size.Height = 0, captured.Size.Width, captured.Size.Height) * 2
                         Dim totalDistance As Integer = Math.Min(oneRound, horizontal + vertical)
-                        Dim degree As Integer = CInt(360 * (totalDistance / oneRound)) + u.BeforeRotateRotation
+                        Dim degree As Integer = CInt(360 * (totalDistance / oneRound)) + captured.BeforeRotateRotation
                         ' Only values above 360 are wrapped: 360 itself and negative angles are
                         ' passed through unchanged.
                         If degree > 360 Then
                             degree = degree Mod 360
                         End If
-                        u.Rotation = degree
+                        captured.Rotation = degree
 
                     Case UnitStatus.Resizing
                         Dim newRect As Rectangle = CalcNewResize(captured, ThisSystem.Mouse.DragDistance, captured.ResizeDirection, captured.FixAspectRatio)
@@ -667,7 +666,7 @@ Public Class Designer
         ' Drawing runs from the last index to index 0, so index 0 ends up on top. This matches Add
         ' and MoveUnitTop, which insert at the front.
         For count As Integer = Me.Units.Count - 1 To 0 Step -1
-            Dim target As Unit = CType(Me.Units.Item(count), Unit)
+            Dim target As Unit = Me.Units(count)
             target.Draw(g, permanentOnly)
 
             ' A shape that is being drawn gets the border while it is still resizing, even though

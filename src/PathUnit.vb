@@ -64,7 +64,7 @@ Public Class PathUnit
             Dim rotationMx As Matrix = New Matrix()
             ' A zero rotation skips this. Otherwise it turns by Rotation degrees about the unit's
             ' centre, truncated to whole pixels.
-            rotationMx.RotateAt(Me.Rotation, New PointF(CType(Me.Size.Width \ 2 + Me.Location.X, Integer), CType(Me.Size.Height \ 2 + Me.Location.Y, Integer)))
+            rotationMx.RotateAt(Me.Rotation, New PointF(Me.Size.Width \ 2 + Me.Location.X, Me.Size.Height \ 2 + Me.Location.Y))
             path.Transform(rotationMx)
             rotationMx.Dispose()
         End If
@@ -95,7 +95,7 @@ Public Class PathUnit
         ' 回転
         If Me.Rotation Then
             Dim rotationMx As Matrix = New Matrix()
-            rotationMx.RotateAt(Me.Rotation, New PointF(CType(Me.Size.Width \ 2 + Me.Location.X, Integer), CType(Me.Size.Height \ 2 + Me.Location.Y, Integer)))
+            rotationMx.RotateAt(Me.Rotation, New PointF(Me.Size.Width \ 2 + Me.Location.X, Me.Size.Height \ 2 + Me.Location.Y))
             path.Transform(rotationMx)
         End If
 

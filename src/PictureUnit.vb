@@ -68,13 +68,11 @@ Public Class PictureUnit
         OriginalImage = SerializeUtility.Deserialize(Of Bitmap)(ObjectBytes)
         ObjectBytes = info.GetValue("Image", GetType(Byte()))
         Image = SerializeUtility.Deserialize(Of Bitmap)(ObjectBytes)
-        Dim currentRevision = Revision
     End Sub
     Public Overrides Sub Restore()
         MyBase.Restore()
         ' Save does not write the binder, so a new one is built here.
         PropertyBinder = New PropertyBinder(Me)
-        Dim currentRevision = Revision
     End Sub
 
     Private Sub New(info As System.Runtime.Serialization.SerializationInfo, context As System.Runtime.Serialization.StreamingContext)

@@ -446,7 +446,6 @@ Public Class PolygonUnit
         fontValue = info.GetValue("fontValue", GetType(Font))
         foreColorValue = info.GetValue("foreColorValue", GetType(Color))
         opacityValue = info.GetByte("opacityValue")
-        Dim currentRevision = Revision
     End Sub
     ''' <summary>
     ''' Caches are rebuilt from the loaded fields. GenerateTextPath uses the saved DpiY.
@@ -459,7 +458,6 @@ Public Class PolygonUnit
         Me.GenerateTextBrush()
         Me.GenerateTextPath()
         PropertyBinder = New PolygonUnitPropertyBinder(Me)
-        Dim currentRevision = Revision
     End Sub
     ''' <summary>
     ''' Bottom-right extent of the rotated box, including the border's outer half. maxX and maxY

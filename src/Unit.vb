@@ -339,8 +339,7 @@ Public Class Unit
 
     Public Overridable ReadOnly Property RSPositionWithBorder As Point
         Get
-            Dim pos As Point = RSPosition
-            Return pos
+            Return RSPosition
         End Get
     End Property
 

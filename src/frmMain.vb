@@ -529,7 +529,7 @@ Public Class frmMain
     End Sub
 
     Private Sub mnuHelpVersionInfo_Click(sender As Object, e As EventArgs) Handles mnuHelpVersionInfo.Click
-        Dim version As String = System.Diagnostics.FileVersionInfo.GetVersionInfo(Me.GetType.Assembly.Location).FileVersion.ToString()
+        Dim version As String = System.Diagnostics.FileVersionInfo.GetVersionInfo(Me.GetType.Assembly.Location).FileVersion
         MsgBox("Web Image Generator " & vbCrLf &
                "Version " & version & vbCrLf &
                vbCrLf &
