@@ -97,9 +97,11 @@ Public Class PathUnit
             Dim rotationMx As Matrix = New Matrix()
             rotationMx.RotateAt(Me.Rotation, New PointF(Me.Size.Width \ 2 + Me.Location.X, Me.Size.Height \ 2 + Me.Location.Y))
             path.Transform(rotationMx)
+            rotationMx.Dispose()
         End If
 
         Dim svgPath = SVGUtil.ToSVGPath(path.PathData)
+        path.Dispose()
         svgPath.Fill = Me.BackColor
         ' Opacity is stored as 0..255 and SVG wants 0..1, so 255 gives 1 and 128 gives about 0.5.
         svgPath.Opacity = Me.Opacity / 255.0F
