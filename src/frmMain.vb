@@ -325,6 +325,11 @@ Public Class frmMain
         mnuEditDeleteAll.Enabled = designer.Units.Count > 0
     End Sub
 
+    Private Sub mnuEdit_DropDownClosed(sender As Object, e As EventArgs) Handles mnuEdit.DropDownClosed
+        'ショートカットキーやツールバーからの貼り付けは閉じたメニューの状態に左右されない
+        mnuEditPaste.Enabled = True
+    End Sub
+
     Private Sub mnuEditCopy_Click(sender As Object, e As EventArgs) Handles mnuEditCopy.Click
         Dim cloneObject As New UnitCollection
         For Each unit As Unit In designer.Units

@@ -240,6 +240,23 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
+    Public Sub Paste_StillWorksAfterTheEditMenuShowedNothingToPaste()
+        Clipboard.SetText("text")
+        Dim edit = DirectCast(Item("mnuEdit"), ToolStripMenuItem)
+        edit.ShowDropDown()
+        Assert.False(DirectCast(Item("mnuEditPaste"), ToolStripMenuItem).Enabled)
+        edit.HideDropDown()
+        Dim original = AddRectangle(designer, New Rectangle(30, 40, 60, 20))
+        original.IsSelected = True
+        Item("btnCopy").PerformClick()
+        Item("btnPaste").PerformClick()
+
+        Dim pasted = designer.SelectedUnits.Single()
+        Assert.NotSame(original, pasted)
+        Assert.Equal(2, Shapes().Count)
+    End Sub
+
+    <Fact>
     Public Sub CopyCanvasAsImageAndAsSvg()
         AddRectangle(designer, New Rectangle(10, 10, 40, 30))
         Clipboard.Clear()
